@@ -20,7 +20,7 @@ Public Class JobTests
         For Each db As String In {Base & "/Baza.db", Base & "/2/Baza.db"}
             Assert.Equal("PDV 25%|0" & vbLf & "Nabava|-3" & vbLf & "Osnovni fond (zarada)|-2" & vbLf & "Nepotpuna plaćanja|-1",
                          Sql(db, "SELECT Naziv, Uvjetan FROM Fondovi ORDER BY ID"))
-            Assert.Equal("1|3" & vbLf & "2|3", Sql(db, "SELECT ID, IDFond FROM Artikli ORDER BY ID"))
+            Assert.Equal("1|-2" & vbLf & "2|-2", Sql(db, "SELECT Artikli.ID, Uvjetan FROM Artikli JOIN Fondovi ON Fondovi.ID = IDFond ORDER BY Artikli.ID"))
             Assert.Equal("0|Osnovno", Sql(db, "SELECT ID, Naziv FROM Skladista"))
             Assert.Equal("Kupac d.o.o.", Sql(db, "SELECT Naziv FROM Partneri"))
         Next
