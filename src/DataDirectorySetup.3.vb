@@ -1719,11 +1719,10 @@ Partial Public Class DataDirectorySetup
 
                         ' Each paid, non-cancelled incoming invoice becomes a single payment
                         ' of its full Sveukupno on PlacenoDatum, with rbr 1. Datum is NOT
-                        ' NULL, so a paid invoice with no PlacenoDatum stops the statement,
-                        ' and with it the rest of the upgrade. The Placeno columns were added
-                        ' in the loop with default 0, so databases that lacked them migrate no
-                        ' rows.
-                        command.CommandText = "INSERT INTO UFakturePlacanje (IDUFakture, Datum, Iznos, rbr) SELECT ID, PlacenoDatum, Sveukupno, 1 FROM UFakture WHERE Placeno = 1 AND storno = 0"
+                        ' NULL, so a paid invoice with no PlacenoDatum is dated on the invoice's
+                        ' own Datum. The Placeno columns were added in the loop with default 0,
+                        ' so databases that lacked them migrate no rows.
+                        command.CommandText = "INSERT INTO UFakturePlacanje (IDUFakture, Datum, Iznos, rbr) SELECT ID, IFNULL(PlacenoDatum, Datum), Sveukupno, 1 FROM UFakture WHERE Placeno = 1 AND storno = 0"
                         command.ExecuteNonQuery()
 
                     End If
@@ -1778,15 +1777,14 @@ Partial Public Class DataDirectorySetup
 
                         ' This works the same way as the incoming-invoice migration: one
                         ' payment of Sveukupno per paid, non-cancelled invoice, dated
-                        ' PlacenoDatum. A NULL PlacenoDatum violates Datum NOT NULL and ends
-                        ' the run in the Catch.
-                        command.CommandText = "INSERT INTO FakturePlacanje (IDFakture, Datum, Iznos, rbr) SELECT ID, PlacenoDatum, Sveukupno, 1 FROM Fakture WHERE Placeno = 1 AND storno = 0"
+                        ' PlacenoDatum, or the invoice's Datum when that is NULL.
+                        command.CommandText = "INSERT INTO FakturePlacanje (IDFakture, Datum, Iznos, rbr) SELECT ID, IFNULL(PlacenoDatum, Datum), Sveukupno, 1 FROM Fakture WHERE Placeno = 1 AND storno = 0"
                         command.ExecuteNonQuery()
 
                         command.CommandText = "CREATE TABLE ""FaktureMaloPlacanje"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""IDFakture"" INTEGER NOT NULL , ""Datum"" DATETIME NOT NULL , ""Iznos"" DECIMAL NOT NULL , ""rbr"" INTEGER NOT NULL )"
                         command.ExecuteNonQuery()
 
-                        command.CommandText = "INSERT INTO FaktureMaloPlacanje (IDFakture, Datum, Iznos, rbr) SELECT ID, PlacenoDatum, Sveukupno, 1 FROM FaktureMalo WHERE Placeno = 1 AND storno = 0"
+                        command.CommandText = "INSERT INTO FaktureMaloPlacanje (IDFakture, Datum, Iznos, rbr) SELECT ID, IFNULL(PlacenoDatum, Datum), Sveukupno, 1 FROM FaktureMalo WHERE Placeno = 1 AND storno = 0"
                         command.ExecuteNonQuery()
 
                     End If

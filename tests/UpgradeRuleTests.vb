@@ -34,6 +34,18 @@ Public Class UpgradeRuleTests
     End Sub
 
     <Fact>
+    Public Sub PaidInvoicesWithoutAPaymentDateArePaidOnTheirOwnDate()
+        Dim db As String = MakeDb(Temp & "/Baza.db")
+        Sql(db, "INSERT INTO UFakture (ID, Datum, Sveukupno, Placeno, PlacenoDatum, storno) VALUES (1, '2026-01-10', 100, 1, NULL, 0), (2, '2026-01-11', 50, 1, '2026-02-01', 0);" &
+                "INSERT INTO Fakture (ID, Datum, Sveukupno, Placeno, PlacenoDatum, storno) VALUES (1, '2026-03-01', 70, 1, NULL, 0);")
+
+        Assert.Equal(0, Run("UPDATE*¸" & db))
+
+        Assert.Equal("1|2026-01-10|100" & vbLf & "2|2026-02-01|50", Sql(db, "SELECT IDUFakture, Datum, Iznos FROM UFakturePlacanje ORDER BY ID"))
+        Assert.Equal("1|2026-03-01|70", Sql(db, "SELECT IDFakture, Datum, Iznos FROM FakturePlacanje"))
+    End Sub
+
+    <Fact>
     Public Sub CancelledDocumentsGetTheirBackLink()
         Dim db As String = MakeDb(Temp & "/Baza.db")
         Assert.Equal(0, Run("UPDATE*¸" & db))
