@@ -46,6 +46,17 @@ Public Class UpgradeRuleTests
     End Sub
 
     <Fact>
+    Public Sub RetailDeliveryNormativeRowsCountAsRetailDeliveryNotes()
+        Dim db As String = MakeDb(Temp & "/Baza.db")
+        Assert.Equal(0, Run("UPDATE*¸" & db))
+        Sql(db, "INSERT INTO DostavniceMalo (ID, storno, Datum, Broj, Partner) VALUES (1, 0, '2026-01-05', 7, 1);" &
+                "INSERT INTO DostavnicaMaloArtikli (ID, IDDostavnica, artikal, IDArtikal, Kolicina) VALUES (1, 1, 1, 1, 3);" &
+                "INSERT INTO DostavnicaMaloNormativ (IDDostavnicaArtikli, IDDostavnica, IDArtikal, Kolicina, Artikal, rbr) VALUES (1, 1, 2, 2, 1, 1);")
+
+        Assert.Equal("1|-3|4" & vbLf & "2|-6|4", Sql(db, "SELECT IDArtikal, Kolicina, VrstaDokumenta FROM ArtikalDnevnikNovi ORDER BY IDArtikal"))
+    End Sub
+
+    <Fact>
     Public Sub CancelledDocumentsGetTheirBackLink()
         Dim db As String = MakeDb(Temp & "/Baza.db")
         Assert.Equal(0, Run("UPDATE*¸" & db))
