@@ -436,7 +436,7 @@ Module Module1
             End If
             For idfirme As Integer = 1 To 10
                 If Not Directory.Exists(DataPath & "\" & idfirme.ToString()) Then
-                    If Directory.Exists(_StariPutDoBaze & "\" & idfirme.ToString()) Then
+                    If Directory.Exists(_StariPutDoBaze & "\" & idfirme.ToString()) OrElse Directory.Exists(UserPath & "\" & idfirme.ToString()) OrElse Directory.Exists(System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\VirtualStore\Program Files (x86)\Fakturiranje" & "\" & idfirme.ToString()) Then
                         Directory.CreateDirectory(DataPath & "\" & idfirme.ToString())
                         If File.Exists(UserPath & "\" & idfirme.ToString() & "\Baza.db") Then
                             File.Copy(UserPath & "\" & idfirme.ToString() & "\Baza.db", DataPath & "\" & idfirme.ToString() & "\Baza.db")

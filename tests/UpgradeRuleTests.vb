@@ -112,12 +112,14 @@ Public Class UpgradeRuleTests
         File.WriteAllText(old & "/config.xml", "old")
         File.WriteAllText(store & "/config.xml", "virtual")
         File.WriteAllText(old & "/Logo.png", "old logo")
+        MakeDb(store & "/4/Baza.db")
         SetRegistry("SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\System", "EnableLUA", "1")
 
         Assert.Equal(0, Run("MOVE*" & old & "¸" & Base.Replace(" ", "<SPACE>")))
 
         Assert.Equal("virtual", File.ReadAllText(Base & "/config.xml"))
         Assert.Equal("old logo", File.ReadAllText(Base & "/Logo.png"))
+        Assert.Equal("0|Osnovno", Sql(Base & "/4/Baza.db", "SELECT ID, Naziv FROM Skladista"))
     End Sub
 
 End Class
