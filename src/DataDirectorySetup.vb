@@ -20,7 +20,7 @@ Partial Public Class DataDirectorySetup
                 d.Attributes = FileAttributes.Normal
 
                 Dim sec As DirectorySecurity = d.GetAccessControl()
-                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, AccessControlType.Allow))
+                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
 
                 d.SetAccessControl(sec)
 
@@ -34,7 +34,7 @@ Partial Public Class DataDirectorySetup
                 d.Attributes = FileAttributes.Normal
 
                 Dim sec As DirectorySecurity = d.GetAccessControl()
-                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, AccessControlType.Allow))
+                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
 
                 d.SetAccessControl(sec)
 
@@ -49,7 +49,7 @@ Partial Public Class DataDirectorySetup
                 d.Attributes = FileAttributes.Normal
 
                 Dim sec As DirectorySecurity = d.GetAccessControl()
-                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, AccessControlType.Allow))
+                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
 
                 d.SetAccessControl(sec)
 
@@ -62,7 +62,7 @@ Partial Public Class DataDirectorySetup
                 d.Attributes = FileAttributes.Normal
 
                 Dim sec As DirectorySecurity = d.GetAccessControl()
-                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, AccessControlType.Allow))
+                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
 
                 d.SetAccessControl(sec)
 
@@ -77,7 +77,7 @@ Partial Public Class DataDirectorySetup
                 d.Attributes = FileAttributes.Normal
 
                 Dim sec As DirectorySecurity = d.GetAccessControl()
-                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, AccessControlType.Allow))
+                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
 
                 d.SetAccessControl(sec)
 
@@ -94,7 +94,7 @@ Partial Public Class DataDirectorySetup
                 d.Attributes = FileAttributes.Normal
 
                 Dim sec As DirectorySecurity = d.GetAccessControl()
-                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, AccessControlType.Allow))
+                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
 
                 d.SetAccessControl(sec)
 
@@ -108,7 +108,7 @@ Partial Public Class DataDirectorySetup
 
                 d.Attributes = FileAttributes.Normal
                 Dim sec As DirectorySecurity = d.GetAccessControl()
-                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, AccessControlType.Allow))
+                sec.AddAccessRule(New FileSystemAccessRule(New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 d.SetAccessControl(sec)
                 d = Nothing
             End If

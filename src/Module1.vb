@@ -107,12 +107,12 @@ Module Module1
             d = Directory.CreateDirectory(DataPath & "/" & id_firme.ToString())
             d.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = d.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             d.SetAccessControl(ds)
             d = Nothing
         Else
             Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & id_firme.ToString())
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             Directory.SetAccessControl(DataPath & "/" & id_firme.ToString(), ds)
             d = Nothing
         End If
@@ -133,12 +133,12 @@ Module Module1
                 dFisk = Directory.CreateDirectory(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija")
                 dFisk.Attributes = FileAttributes.Normal
                 Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 dFisk.SetAccessControl(ds)
                 dFisk = Nothing
             Else
                 Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija")
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 Directory.SetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija", ds)
                 dFisk = Nothing
             End If
@@ -146,12 +146,12 @@ Module Module1
                 dFisk = Directory.CreateDirectory(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/OUT")
                 dFisk.Attributes = FileAttributes.Normal
                 Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 dFisk.SetAccessControl(ds)
                 dFisk = Nothing
             Else
                 Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/OUT")
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 Directory.SetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/OUT", ds)
                 dFisk = Nothing
             End If
@@ -159,12 +159,12 @@ Module Module1
                 dFisk = Directory.CreateDirectory(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/IN")
                 dFisk.Attributes = FileAttributes.Normal
                 Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 dFisk.SetAccessControl(ds)
                 dFisk = Nothing
             Else
                 Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/IN")
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 Directory.SetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/IN", ds)
                 dFisk = Nothing
             End If
@@ -179,12 +179,12 @@ Module Module1
             dFisk = Directory.CreateDirectory(DataPath & "/" & "Fiskalizacija")
             dFisk.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             dFisk.SetAccessControl(ds)
             dFisk = Nothing
         Else
             Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & "Fiskalizacija")
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             Directory.SetAccessControl(DataPath & "/" & "Fiskalizacija", ds)
             dFisk = Nothing
         End If
@@ -192,12 +192,12 @@ Module Module1
             dFisk = Directory.CreateDirectory(DataPath & "/" & "Fiskalizacija/OUT")
             dFisk.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             dFisk.SetAccessControl(ds)
             dFisk = Nothing
         Else
             Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & "Fiskalizacija/OUT")
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             Directory.SetAccessControl(DataPath & "/" & "Fiskalizacija/OUT", ds)
             dFisk = Nothing
         End If
@@ -205,12 +205,12 @@ Module Module1
             dFisk = Directory.CreateDirectory(DataPath & "/" & "Fiskalizacija/IN")
             dFisk.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             dFisk.SetAccessControl(ds)
             dFisk = Nothing
         Else
             Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & "Fiskalizacija/IN")
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             Directory.SetAccessControl(DataPath & "/" & "Fiskalizacija/IN", ds)
             dFisk = Nothing
         End If
@@ -221,12 +221,12 @@ Module Module1
                     dFisk = Directory.CreateDirectory(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija")
                     dFisk.Attributes = FileAttributes.Normal
                     Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     dFisk.SetAccessControl(ds)
                     dFisk = Nothing
                 Else
                     Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija")
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     Directory.SetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija", ds)
 
 
@@ -236,12 +236,12 @@ Module Module1
                     dFisk = Directory.CreateDirectory(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/OUT")
                     dFisk.Attributes = FileAttributes.Normal
                     Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     dFisk.SetAccessControl(ds)
                     dFisk = Nothing
                 Else
                     Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/OUT")
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     Directory.SetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/OUT", ds)
 
 
@@ -251,12 +251,12 @@ Module Module1
                     dFisk = Directory.CreateDirectory(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/IN")
                     dFisk.Attributes = FileAttributes.Normal
                     Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     dFisk.SetAccessControl(ds)
                     dFisk = Nothing
                 Else
                     Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/IN")
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     Directory.SetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/IN", ds)
 
 
@@ -279,7 +279,7 @@ Module Module1
             Dim d As DirectoryInfo = Directory.CreateDirectory(DataPath)
             d.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = d.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             d.SetAccessControl(ds)
             d = Nothing
         End If
