@@ -3217,7 +3217,7 @@ Partial Public Class DataDirectorySetup
                                     End If
 
                                 Catch ex As Exception
-
+                                    MsgBox(ex.Message)
                                 End Try
                             End If
 

@@ -34,7 +34,7 @@ Partial Public Class DataDirectorySetup
                 dbkomanda.ExecuteNonQuery()
             Next
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Function
     Private Function Promijene(_AppPath As String, dbkomanda As SQLiteCommand) As Byte
@@ -52,6 +52,7 @@ Partial Public Class DataDirectorySetup
                 ' leaves it for the next start.
                 File.Delete(_AppPath & "/Promijene.txt")
             Catch ex As Exception
+                MsgBox(ex.Message)
             End Try
         End If
     End Function

@@ -82,11 +82,11 @@ Public Class UpgradeRuleTests
     End Sub
 
     <Fact>
-    Public Sub AFailingChangeScriptStaysForTheNextStart()
+    Public Sub AFailingChangeScriptIsShownAndStaysForTheNextStart()
         MakeDb(Base & "/Baza.db")
         File.WriteAllText(Base & "/Promijene.txt", "INSERT INTO Nema VALUES (1);")
 
-        Assert.Equal(0, Run("UPDATE*0"))
+        Assert.Equal(1, Run("UPDATE*0"))
 
         Assert.True(File.Exists(Base & "/Promijene.txt"))
         Assert.Equal("0|Osnovno", Sql(Base & "/Baza.db", "SELECT ID, Naziv FROM Skladista"))
