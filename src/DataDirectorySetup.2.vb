@@ -6,7 +6,7 @@ Partial Public Class DataDirectorySetup
     ''' The statements run in a fixed order: rename the old table, create the new one, copy the rows
     ''' across by position, then drop the renamed copy. dbKomanda must already be bound to an open
     ''' connection, and its CommandText is overwritten. A table name that matches no Case runs no
-    ''' SQL and leaves the database unchanged.
+    ''' SQL, leaves the database unchanged and returns False; a rebuilt table returns True.
     ''' </summary>
     Private Function PostelajTipovePodataka(ByVal _table_name As String, ByVal dbKomanda As SQLite.SQLiteCommand) As Boolean
 
@@ -515,8 +515,10 @@ Partial Public Class DataDirectorySetup
                               "INSERT INTO [main].[ZiracPromet] SELECT [ID],[Datum],[Iznos],[IDDokument],[Vrsta],[Komentar],[IDZirac],[VrstaDokumenta] FROM [main].[oXHFcGcd04oXHFcGcd04_ZiracPromet];" & _
                               "DROP TABLE [main].[oXHFcGcd04oXHFcGcd04_ZiracPromet]"
                 dbKomanda.ExecuteNonQuery()
+            Case Else
+                Return False
         End Select
-
+        Return True
 
     End Function
 

@@ -447,6 +447,8 @@ Partial Public Class DataDirectorySetup
 
                             Case "PeriodOsnovniArtikli"
                                 If Not drr(i)(1).ToString().Contains("Skonto") Then
+                                    command.CommandText = "ALTER TABLE PeriodOsnovniArtikli ADD Skonto DECIMAL DEFAULT 0"
+                                    command.ExecuteNonQuery()
                                     command.CommandText = "ALTER TABLE PeriodOsnovniArtikli ADD SkontoPosto DECIMAL DEFAULT 0"
                                     command.ExecuteNonQuery()
                                 End If
@@ -2050,13 +2052,13 @@ Partial Public Class DataDirectorySetup
 
                     For i = 0 To drr.Length - 1
 
-                        ' sProvjera becomes a space-separated list of every index name, and
-                        ' each check below is a plain, case-sensitive substring test on that
-                        ' list. A name that is the start of a longer existing name therefore
-                        ' counts as present. For example, "IX_FAKTURA_NORMATIV_1" is found
-                        ' inside "IX_FAKTURA_NORMATIV_1_MALO", so once the second index exists
-                        ' the first is never created.
-                        sProvjera = sProvjera & " " & drr(i)("naziv").ToString()
+                        ' sProvjera becomes a space-separated list of every index name and its
+                        ' CREATE statement, and each check below is a plain, case-sensitive
+                        ' substring test on that list. A name that is the start of a longer
+                        ' existing name therefore counts as present. For example,
+                        ' "IX_FAKTURA_NORMATIV_1" is found inside "IX_FAKTURA_NORMATIV_1_MALO",
+                        ' so once the second index exists the first is never created.
+                        sProvjera = sProvjera & " " & drr(i)("naziv").ToString() & " " & drr(i)("sql").ToString()
 
                     Next
 
@@ -2316,7 +2318,7 @@ Partial Public Class DataDirectorySetup
 
                         command.ExecuteNonQuery()
                     End If
-                    slovo = "IX_Normativ_Naziv"
+                    slovo = "IX_Normativ_Sifra"
                     If sProvjera.Contains(slovo) = False Then
                         command.CommandText = "CREATE UNIQUE INDEX [IX_Normativ_Sifra] ON [Normativ] ([Sifra] ASC)"
 
@@ -3076,20 +3078,19 @@ Partial Public Class DataDirectorySetup
 
                                             ' IDJezik is UNIQUE in IznosiGrupe. A language
                                             ' matched by two of these filters, for example by
-                                            ' Naziv in one and by GID in another, makes the
-                                            ' second insert fail. The Try then skips the
-                                            ' remaining inserts without a message.
+                                            ' Naziv in one and by GID in another, keeps the
+                                            ' words of the first filter that matches it.
                                             command.CommandText = "INSERT INTO IznosiGrupe (IDJezik, Sto, StoM, Tisuca,TisucaM, Milion,MilionM, Milijarda, MilijardaM) SELECT ID, 'sto', 'stotine', 'tisuća', 'tisuće', 'milijun', 'milijuna', 'milijarda', 'milijarde' FROM Jezici WHERE Naziv ='Hrvatski' OR GID =17"
                                             command.ExecuteNonQuery()
 
-                                            command.CommandText = "INSERT INTO IznosiGrupe (IDJezik, Sto, StoM, Tisuca,TisucaM, Milion,MilionM, Milijarda, MilijardaM) SELECT ID, 'sto', 'stotine', 'hiljada', 'hiljade', 'milijun', 'milijuna', 'milijarda', 'milijarde' FROM Jezici WHERE Naziv ='Srpski' OR GID =68"
+                                            command.CommandText = "INSERT OR IGNORE INTO IznosiGrupe (IDJezik, Sto, StoM, Tisuca,TisucaM, Milion,MilionM, Milijarda, MilijardaM) SELECT ID, 'sto', 'stotine', 'hiljada', 'hiljade', 'milijun', 'milijuna', 'milijarda', 'milijarde' FROM Jezici WHERE Naziv ='Srpski' OR GID =68"
                                             command.ExecuteNonQuery()
 
 
-                                            command.CommandText = "INSERT INTO IznosiGrupe (IDJezik, Sto, StoM, Tisuca,TisucaM, Milion,MilionM, Milijarda, MilijardaM) SELECT ID, 'sto', 'stotine', 'tisoč', 'tisoče', 'milijon', 'milijonov', 'milijard', 'milijard' FROM Jezici WHERE Naziv = 'Slovenski' OR GID =72"
+                                            command.CommandText = "INSERT OR IGNORE INTO IznosiGrupe (IDJezik, Sto, StoM, Tisuca,TisucaM, Milion,MilionM, Milijarda, MilijardaM) SELECT ID, 'sto', 'stotine', 'tisoč', 'tisoče', 'milijon', 'milijonov', 'milijard', 'milijard' FROM Jezici WHERE Naziv = 'Slovenski' OR GID =72"
                                             command.ExecuteNonQuery()
 
-                                            command.CommandText = "INSERT INTO IznosiGrupe (IDJezik, Sto, StoM, Tisuca,TisucaM, Milion,MilionM, Milijarda, MilijardaM) SELECT ID, 'hundred', 'hundred', 'thousand', 'thousand', 'million', 'millions', 'billion', 'billions' FROM Jezici WHERE Naziv = 'Engleski' OR Naziv='English' OR GID =22"
+                                            command.CommandText = "INSERT OR IGNORE INTO IznosiGrupe (IDJezik, Sto, StoM, Tisuca,TisucaM, Milion,MilionM, Milijarda, MilijardaM) SELECT ID, 'hundred', 'hundred', 'thousand', 'thousand', 'million', 'millions', 'billion', 'billions' FROM Jezici WHERE Naziv = 'Engleski' OR Naziv='English' OR GID =22"
                                             command.ExecuteNonQuery()
 
                                             ' Every language not matched above gets the same

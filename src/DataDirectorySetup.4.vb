@@ -24,10 +24,10 @@ Partial Public Class DataDirectorySetup
             dbkomanda.Parameters.Add(New SQLiteParameter("@ID", DbType.Int32))
             dbkomanda.Parameters.Add(New SQLiteParameter("@IDAvans", DbType.Int32))
             ' The negative base becomes total minus positive bases. For example, Ukupno 1000 with
-            ' positive bases 500 and 300 gives 200. With no positive bases, SUM is NULL, so
-            ' Osnovica becomes NULL.
+            ' positive bases 500 and 300 gives 200. With no positive bases, Osnovica becomes
+            ' Ukupno.
             dbkomanda.CommandText = "UPDATE AvansRacunPorezi  SET Osnovica = " & _
-                "(SELECT Ukupno FROM AvansRacun WHERE ID = @IDAvans) - (SELECT SUM(Osnovica) FROM AvansRacunPorezi T1 WHERE T1.IDAvans = @IDAvans AND Osnovica >0) WHERE ID = @ID"
+                "(SELECT Ukupno FROM AvansRacun WHERE ID = @IDAvans) - IFNULL((SELECT SUM(Osnovica) FROM AvansRacunPorezi T1 WHERE T1.IDAvans = @IDAvans AND Osnovica >0), 0) WHERE ID = @ID"
             For i = 0 To Fakture.Rows.Count - 1
                 dbkomanda.Parameters(0).Value = Fakture.Rows(i)(0)
                 dbkomanda.Parameters(1).Value = Fakture.Rows(i)(1)
@@ -43,11 +43,11 @@ Partial Public Class DataDirectorySetup
                 Dim fStream As New FileStream(_AppPath & "/Promijene.txt", FileMode.Open)
                 Dim sRead As New StreamReader(fStream)
                 Dim pSQL As String = sRead.ReadToEnd
+                sRead.Close()
+                fStream.Close()
                 dbkomanda.CommandText = pSQL
                 ' The whole file runs as one command text, so it may hold several statements.
                 dbkomanda.ExecuteNonQuery()
-                sRead.Close()
-                fStream.Close()
                 ' The script is deleted only after it executes without error, so a failed run
                 ' leaves it for the next start.
                 File.Delete(_AppPath & "/Promijene.txt")
