@@ -12,7 +12,7 @@ Partial Public Class DataDirectorySetup
 
         ' All flags start as False. The table scan sets a flag only when it sees that table,
         ' and the blocks after the loop create whatever is still False.
-        Dim PostojeraniFakturaArtikliProlazni, PostojeraniAvansRacun, ImaBlagajna, PostojeraniArtikliCijenici, PostojeDostavnice, PostojeraniDobavljaciDostavnice, PostojeDostavniceMalo, PostojeDostavnicaFaktura, PostojiFiskalizacija, PostojeFondovi, Postojerigrupepartnera, PostojeraniArtikliInoNaziv, Postojeraniinventure, PostojeraniBankaIzvodi, banke_izvodi_prometi_novi, PostojiFIFOLIFO, PostojeraniMailAdrese, PostojeraniMailPoruke, postoje_nabavne_akcije, PostojeraninacinPlacanja, PostojeraniNormativ, PostojeraniNormativPravi, PostojeraniOperateri, PostojeraniKontakti, PostojeraniPartneriPrivitci, Postojeraniplaner, PostojeraniPredlosciKomentari, PostojeraniPrivitci, PostojeraniProdajaRate, PostojeraniSkladista, ArtikliSlikePostoje, PostojeraniFakturePlacanje, PostojeraniUFakturePlacanje, PostojeraniValute, Postojeravozila, PostojeraniZabiljeske, PostojeZirac, PostojeraniFakturaArtikli, PostojeraniDodatniTekst As Boolean
+        Dim PostojeFakturaArtikliProlazni, PostojeAvansRacun, ImaBlagajna, PostojeArtikliCjenici, PostojeDostavnice, PostojeDobavljaciDostavnice, PostojeDostavniceMalo, PostojeDostavnicaFaktura, PostojiFiskalizacija, PostojeFondovi, PostojeGrupePartnera, PostojeArtikliInoNaziv, PostojeInventure, PostojeBankaIzvodi, banke_izvodi_prometi_novi, PostojiFIFOLIFO, PostojeMailAdrese, PostojeMailPoruke, postoje_nabavne_akcije, PostojeNacinPlacanja, PostojeNormativ, PostojeNormativPravi, PostojeOperateri, PostojeKontakti, PostojePartneriPrivitci, PostojePlaner, PostojePredlosciKomentari, PostojePrivitci, PostojeProdajaRate, PostojeSkladista, ArtikliSlikePostoje, PostojeFakturePlacanje, PostojeUFakturePlacanje, PostojeValute, PostojeVozila, PostojeZabiljeske, PostojeZirac, DodanFakturaArtikliDodatniTekst, DodanDostavnicaArtikliDodatniTekst As Boolean
 
         ' The return value is not used, and this runs before the connection string is built.
         Call NapraviDirektorije(0)
@@ -129,11 +129,11 @@ Partial Public Class DataDirectorySetup
                                     command.ExecuteNonQuery()
                                 End If
                             Case "ArtikliCjenici"
-                                PostojeraniArtikliCijenici = True
+                                PostojeArtikliCjenici = True
                             Case "PartneriPrivitci"
-                                PostojeraniPartneriPrivitci = True
+                                PostojePartneriPrivitci = True
                             Case "AvansRacun"
-                                PostojeraniAvansRacun = True
+                                PostojeAvansRacun = True
                                 If Not drr(i)(1).ToString().Contains("MailCheck") Then
                                     command.CommandText = "ALTER TABLE AvansRacun ADD MailCheck DATETIME"
                                     command.ExecuteNonQuery()
@@ -203,31 +203,31 @@ Partial Public Class DataDirectorySetup
                                     command.ExecuteNonQuery()
                                 End If
                             Case "DostavnicaMaloPrivitci"
-                                PostojeraniPrivitci = True
+                                PostojePrivitci = True
 
                             Case "DostavnicaPrivitci"
-                                PostojeraniPrivitci = True
+                                PostojePrivitci = True
 
                             Case "FaktureMaloPrivitci"
-                                PostojeraniPrivitci = True
+                                PostojePrivitci = True
 
                             Case "FakturePrivitci"
-                                PostojeraniPrivitci = True
+                                PostojePrivitci = True
 
                             Case "NarudzbenicaPrivitci"
-                                PostojeraniPrivitci = True
+                                PostojePrivitci = True
 
                             Case "PonudePrivitci"
-                                PostojeraniPrivitci = True
+                                PostojePrivitci = True
 
                             Case "PovratDobavljacimaPrivitci"
-                                PostojeraniPrivitci = True
+                                PostojePrivitci = True
 
                             Case "PovratKupcimaPrivitci"
-                                PostojeraniPrivitci = True
+                                PostojePrivitci = True
 
                             Case "UFakturePrivitci"
-                                PostojeraniPrivitci = True
+                                PostojePrivitci = True
                                 If Not drr(i)(1).ToString().Contains("IDUFaktura") Then
                                     ' A plain ADD cannot move data between columns, so the
                                     ' table is copied under a temporary name, recreated with
@@ -238,7 +238,7 @@ Partial Public Class DataDirectorySetup
                                     command.ExecuteNonQuery()
                                 End If
                             Case "FakturaArtikliProlazni"
-                                PostojeraniFakturaArtikliProlazni = True
+                                PostojeFakturaArtikliProlazni = True
                                 If Not drr(i)(1).ToString().Contains("Skonto") Then
                                     command.CommandText = "ALTER TABLE FakturaArtikliProlazni ADD Skonto DECIMAL DEFAULT 0"
                                     command.ExecuteNonQuery()
@@ -260,9 +260,9 @@ Partial Public Class DataDirectorySetup
                                     command.ExecuteNonQuery()
                                 End If
                             Case "PredlosciKomentari"
-                                PostojeraniPredlosciKomentari = True
+                                PostojePredlosciKomentari = True
                             Case "BankaIzvodi"
-                                PostojeraniBankaIzvodi = True
+                                PostojeBankaIzvodi = True
                             Case "ArtikliSlike"
                                 ArtikliSlikePostoje = True
                                 If Not drr(i)(1).ToString().Contains("SlikaFile") Then
@@ -288,19 +288,19 @@ Partial Public Class DataDirectorySetup
                                 PostojeFondovi = True
 
                             Case "Vozila"
-                                Postojeravozila = True
+                                PostojeVozila = True
 
                             Case "Operateri"
-                                PostojeraniOperateri = True
+                                PostojeOperateri = True
                                 If Not drr(i)(1).ToString().Contains("OIB") Then
                                     command.CommandText = "ALTER TABLE ""Operateri"" ADD  ""OIB"" TEXT"
                                     command.ExecuteNonQuery()
                                 End If
                             Case "GrupePartnera"
-                                Postojerigrupepartnera = True
+                                PostojeGrupePartnera = True
 
                             Case "Skladista"
-                                PostojeraniSkladista = True
+                                PostojeSkladista = True
 
                             Case "Artikli"
                                 If Not drr(i)(1).ToString().Contains("IDDobavljac") Then
@@ -346,7 +346,7 @@ Partial Public Class DataDirectorySetup
                                 End If
 
                             Case "DostavniceDobavljaca"
-                                PostojeraniDobavljaciDostavnice = True
+                                PostojeDobavljaciDostavnice = True
 
                                 If Not drr(i)(1).ToString().Contains("Kvacica") Then
                                     command.CommandText = "ALTER TABLE ""DostavniceDobavljaca"" ADD  ""Kvacica"" INTEGER NOT NULL  DEFAULT 0"
@@ -402,14 +402,14 @@ Partial Public Class DataDirectorySetup
                                 End If
 
                             Case "PonudaArtikliIno"
-                                PostojeraniArtikliInoNaziv = True
+                                PostojeArtikliInoNaziv = True
 
                             Case "FakturaArtikli"
                                 If Not drr(i)(1).ToString().Contains("DodatniTekst") Then
                                     command.CommandText = "ALTER TABLE FakturaArtikli ADD ""DodatniTekst"" TEXT"
                                     command.ExecuteNonQuery()
 
-                                    PostojeraniFakturaArtikli = True
+                                    DodanFakturaArtikliDodatniTekst = True
                                 End If
                                 If Not drr(i)(1).ToString().Contains("Skonto") Then
                                     command.CommandText = "ALTER TABLE FakturaArtikli ADD Skonto DECIMAL DEFAULT 0"
@@ -422,7 +422,7 @@ Partial Public Class DataDirectorySetup
                                 If Not drr(i)(1).ToString().Contains("DodatniTekst") Then
                                     command.CommandText = "ALTER TABLE FakturaArtikliMalo ADD ""DodatniTekst"" TEXT"
                                     command.ExecuteNonQuery()
-                                    PostojeraniFakturaArtikli = True
+                                    DodanFakturaArtikliDodatniTekst = True
                                 End If
                                 If Not drr(i)(1).ToString().Contains("Skonto") Then
                                     command.CommandText = "ALTER TABLE FakturaArtikliMalo ADD Skonto DECIMAL DEFAULT 0"
@@ -436,7 +436,7 @@ Partial Public Class DataDirectorySetup
                                 If Not drr(i)(1).ToString().Contains("DodatniTekst") Then
                                     command.CommandText = "ALTER TABLE PonudaArtikli ADD ""DodatniTekst"" TEXT"
                                     command.ExecuteNonQuery()
-                                    PostojeraniFakturaArtikli = True
+                                    DodanFakturaArtikliDodatniTekst = True
                                 End If
                                 If Not drr(i)(1).ToString().Contains("Skonto") Then
                                     command.CommandText = "ALTER TABLE PonudaArtikli ADD Skonto DECIMAL DEFAULT 0"
@@ -456,7 +456,7 @@ Partial Public Class DataDirectorySetup
                                 If Not drr(i)(1).ToString().Contains("DodatniTekst") Then
                                     command.CommandText = "ALTER TABLE PeriodOsnovniArtikli ADD ""DodatniTekst"" TEXT"
                                     command.ExecuteNonQuery()
-                                    PostojeraniFakturaArtikli = True
+                                    DodanFakturaArtikliDodatniTekst = True
                                 End If
 
                             Case "RateOsnovniArtikli"
@@ -470,7 +470,7 @@ Partial Public Class DataDirectorySetup
                                 If Not drr(i)(1).ToString().Contains("DodatniTekst") Then
                                     command.CommandText = "ALTER TABLE RateOsnovniArtikli ADD ""DodatniTekst"" TEXT"
                                     command.ExecuteNonQuery()
-                                    PostojeraniFakturaArtikli = True
+                                    DodanFakturaArtikliDodatniTekst = True
                                 End If
                             Case "Periodicni"
                                 If Not drr(i)(1).ToString().Contains("IDOperater") Then
@@ -503,13 +503,13 @@ Partial Public Class DataDirectorySetup
                                 End If
 
                             Case "Planer"
-                                Postojeraniplaner = True
+                                PostojePlaner = True
 
                             Case "UFakturePlacanje"
-                                PostojeraniUFakturePlacanje = True
+                                PostojeUFakturePlacanje = True
 
                             Case "Valute"
-                                PostojeraniValute = True
+                                PostojeValute = True
 
                                 If Not drr(i)(1).ToString().Contains("Osnovna") Then
                                     command.CommandText = "ALTER TABLE Valute ADD ""Osnovna"" INTEGER NOT NULL  DEFAULT 0"
@@ -552,7 +552,7 @@ Partial Public Class DataDirectorySetup
 
 
                             Case "NacinPlacanja"
-                                PostojeraninacinPlacanja = True
+                                PostojeNacinPlacanja = True
                                 If Not drr(i)(1).ToString().Contains("Oznaka") Then
                                     command.CommandText = "ALTER TABLE NacinPlacanja ADD ""Oznaka"" TEXT"
                                     command.ExecuteNonQuery()
@@ -575,7 +575,7 @@ Partial Public Class DataDirectorySetup
                                     command.ExecuteNonQuery()
                                 End If
                             Case "Zabiljeske"
-                                PostojeraniZabiljeske = True
+                                PostojeZabiljeske = True
                                 If Not drr(i)(1).ToString().Contains("Vrsta") Then
                                     command.CommandText = "ALTER TABLE Zabiljeske ADD ""Vrsta"" INTEGER NOT NULL  DEFAULT 0"
                                     command.ExecuteNonQuery()
@@ -587,13 +587,13 @@ Partial Public Class DataDirectorySetup
                                 End If
 
                             Case "PartneriKontakti"
-                                PostojeraniKontakti = True
+                                PostojeKontakti = True
 
                             Case "FakturePlacanje"
-                                PostojeraniFakturePlacanje = True
+                                PostojeFakturePlacanje = True
 
                             Case "ProdajaRate"
-                                PostojeraniProdajaRate = True
+                                PostojeProdajaRate = True
                                 If Not drr(i)(1).ToString().Contains("TrenutniStatus") Then
                                     command.CommandText = "ALTER TABLE ""ProdajaRate"" ADD COLUMN ""TrenutniStatus"" INTEGER NOT NULL  DEFAULT 1"
                                     command.ExecuteNonQuery()
@@ -610,7 +610,7 @@ Partial Public Class DataDirectorySetup
                                 End If
 
                             Case "NormativPravi"
-                                PostojeraniNormativPravi = True
+                                PostojeNormativPravi = True
                                 If Not drr(i)(1).ToString().Contains("IDFond") Then
                                     command.CommandText = "ALTER TABLE ""NormativPravi"" ADD  ""IDFond"" INTEGER"
                                     command.ExecuteNonQuery()
@@ -626,7 +626,7 @@ Partial Public Class DataDirectorySetup
                                 End If
 
                             Case "Normativ"
-                                PostojeraniNormativ = True
+                                PostojeNormativ = True
                             Case "PonudaDostavnice"
                                 PostojeDostavnicaFaktura = True
                             Case "FakturaDostavnice"
@@ -1201,9 +1201,9 @@ Partial Public Class DataDirectorySetup
                                     command.ExecuteNonQuery()
                                 End If
                             Case "mail_adrese"
-                                PostojeraniMailAdrese = True
+                                PostojeMailAdrese = True
                             Case "mail_poruke"
-                                PostojeraniMailPoruke = True
+                                PostojeMailPoruke = True
 
                             Case "PovratKupcima"
                                 If Not drr(i)(1).ToString().Contains("Temelj") Then
@@ -1282,7 +1282,7 @@ Partial Public Class DataDirectorySetup
                                     ' its own in this loop.
                                     command.CommandText = "ALTER TABLE DostavnicaMaloArtikli ADD ""DodatniTekst"" TEXT"
                                     command.ExecuteNonQuery()
-                                    PostojeraniDodatniTekst = True
+                                    DodanDostavnicaArtikliDodatniTekst = True
                                 End If
                                 If Not drr(i)(1).ToString().Contains("Skonto") Then
                                     command.CommandText = "ALTER TABLE DostavnicaArtikli ADD Skonto DECIMAL DEFAULT 0"
@@ -1309,7 +1309,7 @@ Partial Public Class DataDirectorySetup
                                 command.ExecuteNonQuery()
 
                             Case "Inventure"
-                                Postojeraniinventure = True
+                                PostojeInventure = True
                         End Select
                     Next
 
@@ -1353,7 +1353,7 @@ Partial Public Class DataDirectorySetup
                     End If
 
 
-                    If PostojeraniPartneriPrivitci = False Then
+                    If PostojePartneriPrivitci = False Then
 
                         ' ON DELETE CASCADE acts only on connections where SQLite foreign keys
                         ' are turned on.
@@ -1363,7 +1363,7 @@ Partial Public Class DataDirectorySetup
 
                     ' The attachment and tax tables for advance invoices are created only with
                     ' AvansRacun itself.
-                    If PostojeraniAvansRacun = False Then
+                    If PostojeAvansRacun = False Then
                         command.CommandText = "CREATE TABLE IF NOT EXISTS ""AvansRacun"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""IDPonuda"" INTEGER NOT NULL , ""Datum"" DATETIME NOT NULL , ""Broj"" INTEGER NOT NULL , ""BrojDodatno"" TEXT,""Ukupno"" DECIMAL NOT NULL , ""Porez"" DECIMAL NOT NULL ,""Sveukupno"" DECIMAL NOT NULL ,""Jedinica"" DECIMAL NOT NULL DEFAULT (1),  ""Tecaj"" DECIMAL NOT NULL DEFAULT (1),  ""IDNacPlac"" INTEGER NOT NULL , ""IspisJezik"" INTEGER NOT NULL DEFAULT (0), ""IDValuta"" INTEGER, ""IDOperater"" INTEGER, ""Izradio"" TEXT, ""Model"" TEXT, ""PozivBroj"" TEXT, ""Komentar"" TEXT, ""Storno"" INTEGER NOT NULL  DEFAULT 0, ""StornoDatum"" DATETIME, ""StornoRazlog"" TEXT,""IDFaktura"" INTEGER, ""FakturaSustav"" INTEGER, IDFiskalizacija INTEGER, StornoREF INTEGER)"
 
                         command.ExecuteNonQuery()
@@ -1375,7 +1375,7 @@ Partial Public Class DataDirectorySetup
                         command.ExecuteNonQuery()
                     End If
                     ' The three price-list tables share one flag, taken from ArtikliCjenici.
-                    If PostojeraniArtikliCijenici = False Then
+                    If PostojeArtikliCjenici = False Then
                         command.CommandText = "CREATE  TABLE IF NOT EXISTS  ""ArtikliCjenici"" (""IDArtikal"" INTEGER NOT NULL , ""IDPartner"" INTEGER NOT NULL , ""CijenaRabat"" DECIMAL NOT NULL , ""Vrsta"" INTEGER NOT NULL DEFAULT 0 )"
                         command.ExecuteNonQuery()
 
@@ -1426,7 +1426,7 @@ Partial Public Class DataDirectorySetup
                     ' loop exists. All ten tables here, including
                     ' DostavnicaDobavljacaPrivitci, are created only on a database that has
                     ' none of them.
-                    If PostojeraniPrivitci = False Then
+                    If PostojePrivitci = False Then
 
                         command.CommandText = "CREATE TABLE [DostavnicaMaloPrivitci] ( [ID] INTEGER NOT NULL PRIMARY KEY AUTOINCREMENT, [IDDostavnica] INTEGER NOT NULL CONSTRAINT [rel_dostavnicamalo_privitak] REFERENCES [DostavniceMalo]([ID]) ON DELETE CASCADE, [FileName] TEXT NOT NULL, [File] TEXT NOT NULL)"
                         command.ExecuteNonQuery()
@@ -1463,7 +1463,7 @@ Partial Public Class DataDirectorySetup
 
                     ' Only FakturaArtikliProlazni sets this flag. The retail and offer
                     ' pass-through tables are created only together with it.
-                    If PostojeraniFakturaArtikliProlazni = False Then
+                    If PostojeFakturaArtikliProlazni = False Then
 
                         command.CommandText = "CREATE TABLE [FakturaArtikliProlazni] (  [ID] INTEGER NOT NULL PRIMARY KEY AUTOINCREMENT,  [IDFaktura] INTEGER NOT NULL CONSTRAINT [Faktura_ProlazniArtikli] REFERENCES [Fakture]([ID]) ON DELETE CASCADE,   [Naziv] TEXT,   [DodatniTekst] TEXT,   [NabCijena] DECIMAL,   [Rabat] DECIMAL,   [RabatPosto] DECIMAL,   [Kolicina] DECIMAL,   [Cijena] DECIMAL,   [Mjera] TEXT, [Skonto] DECIMAL,   [SkontoPosto] DECIMAL,    [TBP] INTEGER,   [PorezStopa] DECIMAL,   [PorezIznos] DECIMAL,   [Ukupno] DECIMAL,   [NazivIno] TEXT,   [DodatniTekstIno] TEXT,   [rbr] INTEGER)"
                         command.ExecuteNonQuery()
@@ -1476,13 +1476,13 @@ Partial Public Class DataDirectorySetup
 
                     End If
 
-                    If PostojeraniPredlosciKomentari = False Then
+                    If PostojePredlosciKomentari = False Then
 
                         command.CommandText = "CREATE  TABLE PredlosciKomentari (ID INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , Naziv TEXT NOT NULL , Predlozak TEXT NOT NULL )"
                         command.ExecuteNonQuery()
 
                     End If
-                    If Postojeraniinventure = False Then
+                    If PostojeInventure = False Then
 
                         command.CommandText = "CREATE TABLE [Inventure] (  [ID] INTEGER NOT NULL PRIMARY KEY AUTOINCREMENT,   [Broj] INTEGER NOT NULL,   [Datum] DATETIME NOT NULL,   [Zakljucena] INTEGER NOT NULL DEFAULT (0), [NabavnaVrijednost] DECIMAL NOT NULL DEFAULT (0),   [ProdajnaVrijednost] DECIMAL NOT NULL DEFAULT (0),    [NabavnaRazlika] DECIMAL ,   [ProdajnaRazlika] DECIMAL ,    [BrojArtikala] INTEGER NOT NULL DEFAULT (0), Komentar TEXT)"
                         command.ExecuteNonQuery()
@@ -1491,7 +1491,7 @@ Partial Public Class DataDirectorySetup
                         command.ExecuteNonQuery()
 
                     End If
-                    If PostojeraniBankaIzvodi = False Then
+                    If PostojeBankaIzvodi = False Then
 
                         command.CommandText = "CREATE TABLE [BankaIzvodi] ([ID] INTEGER NOT NULL PRIMARY KEY, [IDZirac] INTEGER NOT NULL CONSTRAINT [IZVODI_ZIRAC] REFERENCES [Zirac]([ID]) ON DELETE CASCADE, [RedniBroj] INTEGER NOT NULL, [DatumUnosa] DATETIME NOT NULL, [DatumIzvadka] DATETIME NOT NULL, [BrojRacun] TEXT NOT NULL, [PocetnoStanje] DECIMAL NOT NULL, [ZavrsnoStanje] DECIMAL NOT NULL, [UkupnoUplata] DECIMAL NOT NULL, [UkupnoIsplata] DECIMAL NOT NULL)"
                         command.ExecuteNonQuery()
@@ -1554,7 +1554,7 @@ Partial Public Class DataDirectorySetup
                     End If
 
                     ' Smjene is created only when Operateri is missing, together with it.
-                    If PostojeraniOperateri = False Then
+                    If PostojeOperateri = False Then
                         command.CommandText = "CREATE  TABLE  IF NOT EXISTS ""Operateri"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""Ime"" TEXT NOT NULL , ""Sifra"" TEXT NOT NULL , ""Lozinka"" TEXT NOT NULL , ""Mail"" TEXT, ""Telefon"" TEXT, ""Mail1"" TEXT , ""Telefon1"" TEXT, ""Ovlasti"" TEXT, ""OIB"" TEXT,""Ovlast"" INTEGER DEFAULT 1, ""Aktivan"" INTEGER DEFAULT 1)"
 
                         command.ExecuteNonQuery()
@@ -1570,7 +1570,7 @@ Partial Public Class DataDirectorySetup
 
                     End If
 
-                    If Postojeravozila = False Then
+                    If PostojeVozila = False Then
                         command.CommandText = "CREATE  TABLE  IF NOT EXISTS ""Vozila"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""Naziv"" TEXT NOT NULL)"
                         command.ExecuteNonQuery()
 
@@ -1580,7 +1580,7 @@ Partial Public Class DataDirectorySetup
                     ' The groups are inserted with fixed IDs 0 and 1. Partneri gets its
                     ' IDGrupa column only here, so that column exists exactly when this table
                     ' was created by this code.
-                    If Postojerigrupepartnera = False Then
+                    If PostojeGrupePartnera = False Then
                         command.CommandText = "CREATE  TABLE ""GrupePartnera"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL  UNIQUE , ""Naziv"" TEXT NOT NULL  UNIQUE )"
                         command.ExecuteNonQuery()
 
@@ -1599,7 +1599,7 @@ Partial Public Class DataDirectorySetup
                     ' Warehouse 0 'Osnovno' is inserted with a fixed ID. The new
                     ' Artikli.IDSkladiste defaults to 0, so every existing article points at
                     ' it.
-                    If PostojeraniSkladista = False Then
+                    If PostojeSkladista = False Then
                         command.CommandText = "CREATE  TABLE ""Skladista"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL  UNIQUE , ""Naziv"" TEXT NOT NULL  UNIQUE )"
                         command.ExecuteNonQuery()
 
@@ -1614,7 +1614,7 @@ Partial Public Class DataDirectorySetup
                     ' DostavnicaArtikli and DostavnicaMaloArtikli in this run. The backfill
                     ' then copies the article or service Dodatno text into lines that have
                     ' none yet.
-                    If PostojeraniDodatniTekst Then
+                    If DodanDostavnicaArtikliDodatniTekst Then
                         command.CommandText = "UPDATE DostavnicaArtikli SET DodatniTekst = (SELECT Dodatno FROM Artikli WHERE Artikli.ID = IDArtikal) WHERE artikal = 1 AND DodatniTekst IS NULL"
                         command.ExecuteNonQuery()
 
@@ -1629,7 +1629,7 @@ Partial Public Class DataDirectorySetup
                         command.ExecuteNonQuery()
 
                     End If
-                    If PostojeraniDobavljaciDostavnice = False Then
+                    If PostojeDobavljaciDostavnice = False Then
 
                         command.CommandText = "CREATE TABLE DostavniceDobavljaca (ID INTEGER PRIMARY KEY, Broj INTEGER, Datum DATETIME, Partner INTEGER, Odgoda INTEGER, storno INTEGER, DobavljacBroj TEXT, Kupovni DECIMAL, Rabat DECIMAL, Ukupno DECIMAL, Porez DECIMAL,  Sveukupno DECIMAL, ProdajaUkupno DECIMAL, IDUFaktura INTEGER , Komentar TEXT, ""IDValuta"" INTEGER, ""Jedinica"" DECIMAL NOT NULL  DEFAULT 1, ""Tecaj"" DECIMAL NOT NULL  DEFAULT 1, ""Kvacica"" INTEGER NOT NULL  DEFAULT 0, ""Ovisni"" DECIMAL NOT NULL  DEFAULT 0)"
                         command.ExecuteNonQuery()
@@ -1644,7 +1644,7 @@ Partial Public Class DataDirectorySetup
                     ' The backfill then copies Dodatno from Artikli (artikal = 1) or Usluge
                     ' (artikal = 0) into lines whose DodatniTekst is still NULL. Lines that
                     ' already have text keep it.
-                    If PostojeraniFakturaArtikli = True Then
+                    If DodanFakturaArtikliDodatniTekst = True Then
 
                         command.CommandText = "UPDATE FakturaArtikli SET DodatniTekst = (SELECT Dodatno FROM Artikli WHERE Artikli.ID = IDArtikal) WHERE artikal = 1 AND DodatniTekst IS NULL"
                         command.ExecuteNonQuery()
@@ -1678,7 +1678,7 @@ Partial Public Class DataDirectorySetup
 
                     End If
 
-                    If PostojeraniArtikliInoNaziv = False Then
+                    If PostojeArtikliInoNaziv = False Then
                         command.CommandText = "CREATE  TABLE ""PonudaArtikliIno"" (""IDPonuda"" INTEGER NOT NULL , ""IDPonudaArtikal"" INTEGER NOT NULL , ""Naziv"" TEXT NOT NULL , ""DodatniTekst"" TEXT)"
                         command.ExecuteNonQuery()
                         command.CommandText = "CREATE  TABLE ""FakturaArtikliIno"" (""IDFaktura"" INTEGER NOT NULL , ""IDFakturaArtikal"" INTEGER NOT NULL , ""Naziv"" TEXT NOT NULL , ""DodatniTekst"" TEXT)"
@@ -1709,13 +1709,13 @@ Partial Public Class DataDirectorySetup
                         command.ExecuteNonQuery()
 
                     End If
-                    If Postojeraniplaner = False Then
+                    If PostojePlaner = False Then
                         command.CommandText = "CREATE  TABLE ""Planer"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""DatumOd"" DATETIME NOT NULL , ""DatumDo"" DATETIME NOT NULL , ""Tekst"" TEXT, ""A"" INTEGER, ""R"" INTEGER, ""G"" INTEGER, ""B"" INTEGER, ""Vrsta"" INTEGER NOT NULL  DEFAULT 0)"
                         command.ExecuteNonQuery()
 
                     End If
 
-                    If PostojeraniUFakturePlacanje = False Then
+                    If PostojeUFakturePlacanje = False Then
                         command.CommandText = "CREATE  TABLE ""UFakturePlacanje"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""IDUFakture"" INTEGER NOT NULL , ""Datum"" DATETIM NOT NULL , ""Iznos"" DECIMAL NOT NULL , ""rbr"" INTEGER NOT NULL )"
                         command.ExecuteNonQuery()
 
@@ -1728,7 +1728,7 @@ Partial Public Class DataDirectorySetup
                         command.ExecuteNonQuery()
 
                     End If
-                    If PostojeraniValute = False Then
+                    If PostojeValute = False Then
                         command.CommandText = "CREATE TABLE ""Valute"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""Sifra"" TEXT NOT NULL , ""Naziv"" TEXT NOT NULL , ""Oznaka"" TEXT NOT NULL, ""Osnovna"" INTEGER NOT NULL  DEFAULT 0, ""NazivIspis"" TEXT NOT NULL  DEFAULT '', ""PodNazivIspis"" TEXT NOT NULL  DEFAULT '', ""NazivIspisMnozina"" TEXT NOT NULL  DEFAULT '', ""PodNazivIspisMnozina"" TEXT NOT NULL  DEFAULT '' )"
                         command.ExecuteNonQuery()
 
@@ -1751,7 +1751,7 @@ Partial Public Class DataDirectorySetup
 
                     ' The fixed IDs 0 and 1 match the DEFAULT 0 given to IDNacPlac on the
                     ' document tables, so existing documents point at the first method.
-                    If PostojeraninacinPlacanja = False Then
+                    If PostojeNacinPlacanja = False Then
                         command.CommandText = "CREATE TABLE ""NacinPlacanja"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""Naziv"" TEXT NOT NULL )"
 
                         command.ExecuteNonQuery()
@@ -1762,18 +1762,18 @@ Partial Public Class DataDirectorySetup
 
                     End If
 
-                    If PostojeraniZabiljeske = False Then
+                    If PostojeZabiljeske = False Then
                         command.CommandText = "CREATE TABLE ""Zabiljeske"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""Rtf"" TEXT NOT NULL , ""Datum"" DATETIME, ""IDPartner"" INTEGER, ""Vrsta"" INTEGER NOT NULL  DEFAULT 0)"
                         command.ExecuteNonQuery()
 
                     End If
 
-                    If PostojeraniKontakti = False Then
+                    If PostojeKontakti = False Then
                         command.CommandText = "CREATE TABLE ""PartneriKontakti"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""Ime"" TEXT NOT NULL , ""Email"" TEXT, ""Telefoni"" TEXT, ""IDPartner"" INTEGER NOT NULL )"
                         command.ExecuteNonQuery()
 
                     End If
-                    If PostojeraniFakturePlacanje = False Then
+                    If PostojeFakturePlacanje = False Then
                         command.CommandText = "CREATE TABLE ""FakturePlacanje"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""IDFakture"" INTEGER NOT NULL , ""Datum"" DATETIME NOT NULL , ""Iznos"" DECIMAL NOT NULL , ""rbr"" INTEGER NOT NULL )"
                         command.ExecuteNonQuery()
 
@@ -1793,7 +1793,7 @@ Partial Public Class DataDirectorySetup
 
                     ' Everything from ProdajaRate through PeriodicniIzvrseno is created under
                     ' one flag taken from ProdajaRate.
-                    If PostojeraniProdajaRate = False Then
+                    If PostojeProdajaRate = False Then
                         command.CommandText = "CREATE TABLE ""ProdajaRate"" (""ID"" INTEGER PRIMARY KEY  AUTOINCREMENT  NOT NULL , ""Datum"" DATETIME NOT NULL , ""BrojRata"" INTEGER NOT NULL , ""OpcijaRate"" INTEGER NOT NULL , ""SDUM"" INTEGER NOT NULL , ""SBD"" INTEGER NOT NULL , ""SBDV"" INTEGER NOT NULL , ""SDUMK"" INTEGER NOT NULL , ""SDUMD"" INTEGER NOT NULL , ""BoolArtikliTekst"" INTEGER NOT NULL  DEFAULT 0, ""DodatniTekstArtikli"" TEXT, ""UvecanjePosto"" DECIMAL NOT NULL  DEFAULT 0, ""VrstaDokumenta"" INTEGER NOT NULL  DEFAULT 0)"
                         command.ExecuteNonQuery()
 
@@ -1821,7 +1821,7 @@ Partial Public Class DataDirectorySetup
                     End If
                     ' The normative price tables and all four document normative tables are
                     ' created only when NormativPravi is missing.
-                    If PostojeraniNormativPravi = False Then
+                    If PostojeNormativPravi = False Then
                         command.CommandText = "CREATE TABLE [NormativPravi] ([ID] INTEGER PRIMARY KEY NOT NULL , [Sifra] TEXT  NOT NULL,[Naziv] TEXT NOT NULL, [IDPorez] INTEGER NOT NULL, [IDMjera] INTEGER NOT NULL, [Cijena] DECIMAL NOT NULL)"
                         command.ExecuteNonQuery()
 
@@ -1841,7 +1841,7 @@ Partial Public Class DataDirectorySetup
                         command.ExecuteNonQuery()
                     End If
 
-                    If PostojeraniNormativ = False Then
+                    If PostojeNormativ = False Then
                         command.CommandText = "CREATE TABLE [Normativ] ([ID] INTEGER PRIMARY KEY NOT NULL , [Sifra] TEXT  NOT NULL,[Naziv] TEXT NOT NULL)"
                         command.ExecuteNonQuery()
                         command.CommandText = "CREATE TABLE [NormativArtikli] ([ID] INTEGER PRIMARY KEY NOT NULL , [IDNormativ] INTEGER NOT NULL , [IDArtikal] INTEGER NOT NULL , [Artikal] INTEGER NOT NULL , [Kolicina] DECIMAL NOT NULL , [Rabat] DECIMAL NOT NULL , [rbr] INTEGER NOT NULL )"
@@ -1850,12 +1850,12 @@ Partial Public Class DataDirectorySetup
                     End If
 
 
-                    If PostojeraniMailAdrese = False Then
+                    If PostojeMailAdrese = False Then
                         command.CommandText = "CREATE TABLE [mail_adrese] ([ID] INTEGER  NOT NULL PRIMARY KEY AUTOINCREMENT,[adresa] TEXT  NOT NULL,[naziv] TEXT  NULL)"
                         command.ExecuteNonQuery()
                     End If
 
-                    If PostojeraniMailPoruke = False Then
+                    If PostojeMailPoruke = False Then
                         command.CommandText = "CREATE TABLE [mail_poruke] ([ID] INTEGER  NOT NULL PRIMARY KEY AUTOINCREMENT,[poruka] TEXT  NOT NULL, [naslov] TEXT  NULL)"
                         command.ExecuteNonQuery()
                     End If
@@ -2740,7 +2740,7 @@ Partial Public Class DataDirectorySetup
                     ' The flag is False only when DostavniceDobavljaca was created earlier in
                     ' this run. These indexes, including the unique one on Valute.Sifra, are
                     ' therefore added only on such databases.
-                    If PostojeraniDobavljaciDostavnice = False Then
+                    If PostojeDobavljaciDostavnice = False Then
 
 
                         slovo = "IDX_DOSTAVNICEDOBAVLJACAARTIKLI_IDARTIKAL"
@@ -2849,7 +2849,7 @@ Partial Public Class DataDirectorySetup
                     Dim odt As DataTable
                     Dim slovo As String
                     Dim iznosibroj As Boolean
-                    Dim PostojeraniSucelje As Boolean
+                    Dim PostojeSucelje As Boolean
                     Dim drr As DataRow()
                     Dim obj As Object
                     Dim i As Integer
@@ -3044,7 +3044,7 @@ Partial Public Class DataDirectorySetup
                                     End If
 
                                 Case "Sucelje"
-                                    PostojeraniSucelje = True
+                                    PostojeSucelje = True
 
                             End Select
                         Next
@@ -3226,15 +3226,15 @@ Partial Public Class DataDirectorySetup
                         End If
                         ' Sucelje is created empty; its indexes are added below in the same
                         ' run.
-                        If PostojeraniSucelje = False Then
+                        If PostojeSucelje = False Then
                             command.CommandText = "CREATE  TABLE ""Sucelje"" (""IDJezik"" INTEGER PRIMARY KEY  NOT NULL , ""Sta"" TEXT NOT NULL , ""Vrijednost"" TEXT NOT NULL )"
                             command.ExecuteNonQuery()
                         Else
-                            ' PostojeraniFakturaArtikliProlazni comes from the main-database
+                            ' PostojeFakturaArtikliProlazni comes from the main-database
                             ' pass. It is False only when FakturaArtikliProlazni did not exist
                             ' before this run, so these label changes happen only on the run
                             ' that creates the pass-through line tables.
-                            If PostojeraniFakturaArtikliProlazni = False Then
+                            If PostojeFakturaArtikliProlazni = False Then
                                 command.CommandText = "UPDATE Rijeci SET Vrijednost = 'Rabat (%)' WHERE Sta= 'RabatPosto' "
                                 command.ExecuteNonQuery()
                                 command.CommandText = "UPDATE Rijeci SET Vrijednost = 'Rabat' WHERE Sta= 'RabatIznos' "
