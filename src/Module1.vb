@@ -10,33 +10,33 @@ Module Module1
 
 
     Sub Main()
-        Dim _StariPutDoBaze As String = String.Empty
+        Dim naredba As String = String.Empty
         Dim s_Combined As New System.Text.StringBuilder
         For Each s_Component In My.Application.CommandLineArgs
             If s_Component.Length > 0 Then
                 s_Combined.Append(s_Component.Replace("<SPACE>", " "))
             End If
         Next s_Component
-        _StariPutDoBaze = s_Combined.ToString()
-        If _StariPutDoBaze.Length = 0 Then
-            _StariPutDoBaze = "UPDATE*0"
+        naredba = s_Combined.ToString()
+        If naredba.Length = 0 Then
+            naredba = "UPDATE*0"
         End If
-        Dim Parse As String() = _StariPutDoBaze.Split("*".ToCharArray())
+        Dim Parse As String() = naredba.Split("*".ToCharArray())
 
         Select Case Parse(0)
             Case "UPDATE"
 
-                Dim ids_firmi As String() = Parse(1).Split("¸".ToCharArray())
-                If ids_firmi.Length > 0 Then
-                    If ids_firmi(0).Length > 0 Then
-                        Dim ids_firmi2 As String() = ids_firmi(0).Split("|".ToCharArray())
-                        For i As Integer = 0 To ids_firmi2.Length - 1
-                            Dim cls As New DataDirectorySetup(CInt(ids_firmi2(i)), Nothing)
+                Dim parametri As String() = Parse(1).Split("¸".ToCharArray())
+                If parametri.Length > 0 Then
+                    If parametri(0).Length > 0 Then
+                        Dim ids_firmi As String() = parametri(0).Split("|".ToCharArray())
+                        For i As Integer = 0 To ids_firmi.Length - 1
+                            Dim cls As New DataDirectorySetup(CInt(ids_firmi(i)), Nothing)
                             cls = Nothing
                         Next
                     Else
-                        If ids_firmi.Length > 1 Then
-                            Dim cls As New DataDirectorySetup(-1, ids_firmi(1))
+                        If parametri.Length > 1 Then
+                            Dim cls As New DataDirectorySetup(-1, parametri(1))
                             cls = Nothing
                         End If
                     End If
