@@ -101,18 +101,18 @@ Module Module1
 
 
 	Private Function LicencaDirektoriji(DataPath As String, id_firme As Integer) As Byte
-		Dim AccessRule As IdentityReference = New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing)
+		Dim BuiltinUsers As IdentityReference = New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing)
         Dim d As DirectoryInfo
         If Not File.Exists(DataPath & "/" & id_firme.ToString()) Then
             d = Directory.CreateDirectory(DataPath & "/" & id_firme.ToString())
             d.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = d.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             d.SetAccessControl(ds)
             d = Nothing
         Else
             Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & id_firme.ToString())
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             Directory.SetAccessControl(DataPath & "/" & id_firme.ToString(), ds)
             d = Nothing
         End If
@@ -124,7 +124,7 @@ Module Module1
                 Dim FInfo As New FileInfo(DataPath & "\" & id_firme.ToString() & "\Baza.db")
                 FInfo.Attributes = FileAttributes.Normal
                 Dim ac As FileSecurity = FInfo.GetAccessControl()
-                ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                 FInfo.SetAccessControl(ac)
                 FInfo = Nothing
             End If
@@ -133,12 +133,12 @@ Module Module1
                 dFisk = Directory.CreateDirectory(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija")
                 dFisk.Attributes = FileAttributes.Normal
                 Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 dFisk.SetAccessControl(ds)
                 dFisk = Nothing
             Else
                 Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija")
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 Directory.SetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija", ds)
                 dFisk = Nothing
             End If
@@ -146,12 +146,12 @@ Module Module1
                 dFisk = Directory.CreateDirectory(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/OUT")
                 dFisk.Attributes = FileAttributes.Normal
                 Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 dFisk.SetAccessControl(ds)
                 dFisk = Nothing
             Else
                 Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/OUT")
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 Directory.SetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/OUT", ds)
                 dFisk = Nothing
             End If
@@ -159,12 +159,12 @@ Module Module1
                 dFisk = Directory.CreateDirectory(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/IN")
                 dFisk.Attributes = FileAttributes.Normal
                 Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 dFisk.SetAccessControl(ds)
                 dFisk = Nothing
             Else
                 Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/IN")
-                ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 Directory.SetAccessControl(DataPath & "/" & id_firme.ToString() & "/Fiskalizacija/IN", ds)
                 dFisk = Nothing
             End If
@@ -173,18 +173,18 @@ Module Module1
 
 
     Private Function FiskalizacijaDirektoriji(_StariPutDoBaze As String, DataPath As String) As Byte
-        Dim AccessRule As IdentityReference = New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing)
+        Dim BuiltinUsers As IdentityReference = New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing)
         Dim dFisk As DirectoryInfo
         If Not Directory.Exists(DataPath & "/" & "Fiskalizacija") Then
             dFisk = Directory.CreateDirectory(DataPath & "/" & "Fiskalizacija")
             dFisk.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             dFisk.SetAccessControl(ds)
             dFisk = Nothing
         Else
             Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & "Fiskalizacija")
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             Directory.SetAccessControl(DataPath & "/" & "Fiskalizacija", ds)
             dFisk = Nothing
         End If
@@ -192,12 +192,12 @@ Module Module1
             dFisk = Directory.CreateDirectory(DataPath & "/" & "Fiskalizacija/OUT")
             dFisk.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             dFisk.SetAccessControl(ds)
             dFisk = Nothing
         Else
             Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & "Fiskalizacija/OUT")
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             Directory.SetAccessControl(DataPath & "/" & "Fiskalizacija/OUT", ds)
             dFisk = Nothing
         End If
@@ -205,12 +205,12 @@ Module Module1
             dFisk = Directory.CreateDirectory(DataPath & "/" & "Fiskalizacija/IN")
             dFisk.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             dFisk.SetAccessControl(ds)
             dFisk = Nothing
         Else
             Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & "Fiskalizacija/IN")
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             Directory.SetAccessControl(DataPath & "/" & "Fiskalizacija/IN", ds)
             dFisk = Nothing
         End If
@@ -221,12 +221,12 @@ Module Module1
                     dFisk = Directory.CreateDirectory(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija")
                     dFisk.Attributes = FileAttributes.Normal
                     Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     dFisk.SetAccessControl(ds)
                     dFisk = Nothing
                 Else
                     Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija")
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     Directory.SetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija", ds)
 
 
@@ -236,12 +236,12 @@ Module Module1
                     dFisk = Directory.CreateDirectory(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/OUT")
                     dFisk.Attributes = FileAttributes.Normal
                     Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     dFisk.SetAccessControl(ds)
                     dFisk = Nothing
                 Else
                     Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/OUT")
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     Directory.SetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/OUT", ds)
 
 
@@ -251,12 +251,12 @@ Module Module1
                     dFisk = Directory.CreateDirectory(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/IN")
                     dFisk.Attributes = FileAttributes.Normal
                     Dim ds As DirectorySecurity = dFisk.GetAccessControl()
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     dFisk.SetAccessControl(ds)
                     dFisk = Nothing
                 Else
                     Dim ds As DirectorySecurity = Directory.GetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/IN")
-                    ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+                    ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                     Directory.SetAccessControl(DataPath & "/" & idfirme.ToString() & "/Fiskalizacija/IN", ds)
 
 
@@ -273,13 +273,13 @@ Module Module1
 	Private Function MoveDirektoriji(_StariPutDoBaze As String, DataPath As String) As Byte
 
 		Dim UserPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\VirtualStore\Program Files\Fakturiranje"
-		Dim AccessRule As IdentityReference = New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing)
+		Dim BuiltinUsers As IdentityReference = New SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, Nothing)
         Dim Vrednost As Object
         If Not Directory.Exists(DataPath) Then
             Dim d As DirectoryInfo = Directory.CreateDirectory(DataPath)
             d.Attributes = FileAttributes.Normal
             Dim ds As DirectorySecurity = d.GetAccessControl()
-            ds.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            ds.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             d.SetAccessControl(ds)
             d = Nothing
         End If
@@ -298,7 +298,7 @@ Module Module1
                     Dim FInfo As New FileInfo(DataPath & "\Baza.db")
                     FInfo.Attributes = FileAttributes.Normal
                     Dim ac As FileSecurity = FInfo.GetAccessControl()
-                    ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                     FInfo.SetAccessControl(ac)
                     FInfo = Nothing
                 End If
@@ -323,7 +323,7 @@ Module Module1
                     Dim FInfo As New FileInfo(DataPath & "\Data\Baza.db")
                     FInfo.Attributes = FileAttributes.Normal
                     Dim ac As FileSecurity = FInfo.GetAccessControl()
-                    ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                     FInfo.SetAccessControl(ac)
                     FInfo = Nothing
                 End If
@@ -342,7 +342,7 @@ Module Module1
                     Dim FInfo As New FileInfo(DataPath & "\config.xml")
                     FInfo.Attributes = FileAttributes.Normal
                     Dim ac As FileSecurity = FInfo.GetAccessControl()
-                    ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                     FInfo.SetAccessControl(ac)
                     FInfo = Nothing
                 End If
@@ -360,7 +360,7 @@ Module Module1
                     Dim FInfo As New FileInfo(DataPath & "\Logo.png")
                     FInfo.Attributes = FileAttributes.Normal
                     Dim ac As FileSecurity = FInfo.GetAccessControl()
-                    ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                     FInfo.SetAccessControl(ac)
                     FInfo = Nothing
                 End If
@@ -377,7 +377,7 @@ Module Module1
                     Dim FInfo As New FileInfo(DataPath & "\Auti.db")
                     FInfo.Attributes = FileAttributes.Normal
                     Dim ac As FileSecurity = FInfo.GetAccessControl()
-                    ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                     FInfo.SetAccessControl(ac)
                     FInfo = Nothing
                 End If
@@ -394,7 +394,7 @@ Module Module1
                     Dim FInfo As New FileInfo(DataPath & "\Jezici.sqlite")
                     FInfo.Attributes = FileAttributes.Normal
                     Dim ac As FileSecurity = FInfo.GetAccessControl()
-                    ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                     FInfo.SetAccessControl(ac)
                     FInfo = Nothing
                 End If
@@ -412,7 +412,7 @@ Module Module1
                     Dim FInfo As New FileInfo(DataPath & "\Poste.sqlite")
                     FInfo.Attributes = FileAttributes.Normal
                     Dim ac As FileSecurity = FInfo.GetAccessControl()
-                    ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                     FInfo.SetAccessControl(ac)
                     FInfo = Nothing
                 End If
@@ -429,7 +429,7 @@ Module Module1
                     Dim FInfo As New FileInfo(DataPath & "\Licenca.license")
                     FInfo.Attributes = FileAttributes.Normal
                     Dim ac As FileSecurity = FInfo.GetAccessControl()
-                    ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                    ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                     FInfo.SetAccessControl(ac)
                     FInfo = Nothing
                 End If
@@ -449,7 +449,7 @@ Module Module1
                             Dim FInfo As New FileInfo(DataPath & "\" & idfirme.ToString() & "\Baza.db")
                             FInfo.Attributes = FileAttributes.Normal
                             Dim ac As FileSecurity = FInfo.GetAccessControl()
-                            ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                            ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                             FInfo.SetAccessControl(ac)
                             FInfo = Nothing
                         End If
@@ -465,7 +465,7 @@ Module Module1
                             Dim FInfo As New FileInfo(DataPath & "\" & idfirme.ToString() & "\config.xml")
                             FInfo.Attributes = FileAttributes.Normal
                             Dim ac As FileSecurity = FInfo.GetAccessControl()
-                            ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                            ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                             FInfo.SetAccessControl(ac)
                             FInfo = Nothing
                         End If
@@ -481,7 +481,7 @@ Module Module1
                             Dim FInfo As New FileInfo(DataPath & "\" & idfirme.ToString() & "\Logo.png")
                             FInfo.Attributes = FileAttributes.Normal
                             Dim ac As FileSecurity = FInfo.GetAccessControl()
-                            ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                            ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                             FInfo.SetAccessControl(ac)
                             FInfo = Nothing
                         End If
@@ -501,7 +501,7 @@ Module Module1
                         Dim FInfo As New FileInfo(DataPath & "\Baza.db")
                         FInfo.Attributes = FileAttributes.Normal
                         Dim ac As FileSecurity = FInfo.GetAccessControl()
-                        ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                        ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                         FInfo.SetAccessControl(ac)
                         FInfo = Nothing
                     End If
@@ -519,7 +519,7 @@ Module Module1
                         Dim FInfo As New FileInfo(DataPath & "\Data\Baza.db")
                         FInfo.Attributes = FileAttributes.Normal
                         Dim ac As FileSecurity = FInfo.GetAccessControl()
-                        ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                        ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                         FInfo.SetAccessControl(ac)
                         FInfo = Nothing
                     End If
@@ -532,7 +532,7 @@ Module Module1
                         Dim FInfo As New FileInfo(DataPath & "\config.xml")
                         FInfo.Attributes = FileAttributes.Normal
                         Dim ac As FileSecurity = FInfo.GetAccessControl()
-                        ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                        ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                         FInfo.SetAccessControl(ac)
                         FInfo = Nothing
                     End If
@@ -545,7 +545,7 @@ Module Module1
                         Dim FInfo As New FileInfo(DataPath & "\Logo.png")
                         FInfo.Attributes = FileAttributes.Normal
                         Dim ac As FileSecurity = FInfo.GetAccessControl()
-                        ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                        ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                         FInfo.SetAccessControl(ac)
                         FInfo = Nothing
                     End If
@@ -558,7 +558,7 @@ Module Module1
                         Dim FInfo As New FileInfo(DataPath & "\Auti.db")
                         FInfo.Attributes = FileAttributes.Normal
                         Dim ac As FileSecurity = FInfo.GetAccessControl()
-                        ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                        ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                         FInfo.SetAccessControl(ac)
                         FInfo = Nothing
                     End If
@@ -571,7 +571,7 @@ Module Module1
                         Dim FInfo As New FileInfo(DataPath & "\Jezici.sqlite")
                         FInfo.Attributes = FileAttributes.Normal
                         Dim ac As FileSecurity = FInfo.GetAccessControl()
-                        ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                        ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                         FInfo.SetAccessControl(ac)
                         FInfo = Nothing
                     End If
@@ -584,7 +584,7 @@ Module Module1
                         Dim FInfo As New FileInfo(DataPath & "\Poste.sqlite")
                         FInfo.Attributes = FileAttributes.Normal
                         Dim ac As FileSecurity = FInfo.GetAccessControl()
-                        ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                        ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                         FInfo.SetAccessControl(ac)
                         FInfo = Nothing
                     End If
@@ -597,7 +597,7 @@ Module Module1
                         Dim FInfo As New FileInfo(DataPath & "\Licenca.license")
                         FInfo.Attributes = FileAttributes.Normal
                         Dim ac As FileSecurity = FInfo.GetAccessControl()
-                        ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                        ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                         FInfo.SetAccessControl(ac)
                         FInfo = Nothing
                     End If
@@ -613,7 +613,7 @@ Module Module1
                                 Dim FInfo As New FileInfo(DataPath & "\" & idfirme.ToString() & "\Baza.db")
                                 FInfo.Attributes = FileAttributes.Normal
                                 Dim ac As FileSecurity = FInfo.GetAccessControl()
-                                ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                                ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                                 FInfo.SetAccessControl(ac)
                                 FInfo = Nothing
                             End If
@@ -625,7 +625,7 @@ Module Module1
                                 Dim FInfo As New FileInfo(DataPath & "\" & idfirme.ToString() & "\config.xml")
                                 FInfo.Attributes = FileAttributes.Normal
                                 Dim ac As FileSecurity = FInfo.GetAccessControl()
-                                ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                                ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                                 FInfo.SetAccessControl(ac)
                                 FInfo = Nothing
                             End If
@@ -636,7 +636,7 @@ Module Module1
                                 Dim FInfo As New FileInfo(DataPath & "\" & idfirme.ToString() & "\Logo.png")
                                 FInfo.Attributes = FileAttributes.Normal
                                 Dim ac As FileSecurity = FInfo.GetAccessControl()
-                                ac.AddAccessRule(New FileSystemAccessRule(AccessRule, FileSystemRights.FullControl, AccessControlType.Allow))
+                                ac.AddAccessRule(New FileSystemAccessRule(BuiltinUsers, FileSystemRights.FullControl, AccessControlType.Allow))
                                 FInfo.SetAccessControl(ac)
                                 FInfo = Nothing
                             End If
