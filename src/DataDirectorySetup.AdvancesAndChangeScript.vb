@@ -6,17 +6,17 @@ Partial Public Class DataDirectorySetup
     Private Function ProvijeraAvansi(dbkomanda As SQLiteCommand) As Byte
         Try
             dbkomanda.CommandText = "SELECT ID, IDAvans FROM AvansRacunPorezi WHERE Osnovica <0"
-            Dim Fakture As New DataTable("Avansi")
-            With Fakture.Columns
+            Dim Avansi As New DataTable("Avansi")
+            With Avansi.Columns
                 .Add("ID", GetType(System.Int32))
                 .Add("IDAvans", GetType(System.Int32))
              End With
             ' IDs are buffered and the reader closed first, because the same command is then
             ' reused for the updates.
-            Dim dataReader_O = dbkomanda.ExecuteReader()
-            With dataReader_O
+            Dim dataReader = dbkomanda.ExecuteReader()
+            With dataReader
                 Do While .Read = True
-                    Fakture.Rows.Add(dataReader_O.Item(0), dataReader_O.Item(1))
+                    Avansi.Rows.Add(dataReader.Item(0), dataReader.Item(1))
                 Loop
                 .Close()
             End With
@@ -28,9 +28,9 @@ Partial Public Class DataDirectorySetup
             ' Ukupno.
             dbkomanda.CommandText = "UPDATE AvansRacunPorezi  SET Osnovica = " & _
                 "(SELECT Ukupno FROM AvansRacun WHERE ID = @IDAvans) - IFNULL((SELECT SUM(Osnovica) FROM AvansRacunPorezi T1 WHERE T1.IDAvans = @IDAvans AND Osnovica >0), 0) WHERE ID = @ID"
-            For i = 0 To Fakture.Rows.Count - 1
-                dbkomanda.Parameters(0).Value = Fakture.Rows(i)(0)
-                dbkomanda.Parameters(1).Value = Fakture.Rows(i)(1)
+            For i = 0 To Avansi.Rows.Count - 1
+                dbkomanda.Parameters(0).Value = Avansi.Rows(i)(0)
+                dbkomanda.Parameters(1).Value = Avansi.Rows(i)(1)
                 dbkomanda.ExecuteNonQuery()
             Next
         Catch ex As Exception
