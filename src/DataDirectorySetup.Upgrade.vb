@@ -20,7 +20,6 @@ Partial Public Class DataDirectorySetup
 
         Dim cnString = String.Empty
         sProvjera = String.Empty
-        Dim tip As String
 
         ' An explicit _FilePath takes priority, and ID_Firme is then not used to build the
         ' path.
@@ -92,8 +91,6 @@ Partial Public Class DataDirectorySetup
                     drr = odt.Select("type = 'table'", "naziv")
 
                     For i = 0 To drr.Length - 1
-
-                        tip = drr(i)(0).ToString()
 
                         Select Case drr(i)(0).ToString()
                             Case "ArtikliFIFOLIFO"
@@ -859,9 +856,6 @@ Partial Public Class DataDirectorySetup
                                     command.CommandText = "UPDATE UFakture SET Rabat = (SELECT SUM(Rabat * Kolicina) FROM UFaktureArtikli WHERE IDUFaktura = UFakture.ID)"
                                     command.ExecuteNonQuery()
 
-                                Else
-                                    Dim ima_porez As Boolean
-                                    ima_porez = True
                                 End If
                                 If Not drr(i)(1).ToString().Contains("IDValuta") Then
 
